@@ -149,8 +149,8 @@ Public Class HiEditor
         End If
         ' Image.FromFile throws when a file is missing, so both images must sit next to the
         ' executable. MyImage marks an open card and MyImage1 a collapsed one.
-        MyImage = CType(System.Drawing.Image.FromFile(Application.StartupPath & "\bar.jpg"), Bitmap)
-        MyImage1 = CType(System.Drawing.Image.FromFile(Application.StartupPath & "\bar1.jpg"), Bitmap)
+        MyImage = CType(System.Drawing.Image.FromFile(IO.Path.Combine(Application.StartupPath, "bar.jpg")), Bitmap)
+        MyImage1 = CType(System.Drawing.Image.FromFile(IO.Path.Combine(Application.StartupPath, "bar1.jpg")), Bitmap)
         Me.TextArea.BackColor = WindowBackColor
     End Sub
 
@@ -460,6 +460,7 @@ Public Class HiEditor
                     e.Handled = True
 
                 Case ChrW(End_func)               '終了
+                    MenuItemEnd_Click(sender, e)
                     e.Handled = True
 
                 Case ChrW(CancelDel_func)            '削除を取り消す
@@ -532,7 +533,7 @@ Public Class HiEditor
         Dim n As Long
         If e.Control = True Then
             CtrlOn = True
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case KeyArrowUp                                 'カードを上に移動する
                     If i > 0 Then
                         Dim NextCard As Long = GetNextCardIndex(CInt(i), Direct.Up)
@@ -681,14 +682,14 @@ Public Class HiEditor
                 Case Keys.D1 To Keys.D9                       '開閉レベルを固定する
                     ' Keys.D1 to D9 are the character codes of "1" to "9". For example Keys.D3 is
                     ' 51, ChrW(51) is "3", and Val gives 3.
-                    FixLevelDisplay(CInt(Val(ChrW(e.KeyValue))))
+                    FixLevelDisplay(CInt(Val(ChrW(e.KeyCode))))
                     e.Handled = True
             End Select
 
             'Altキーが押された場合の処理
         ElseIf e.Alt = True Then
             AltOn = True
-            Select Case e.KeyValue
+            Select Case e.KeyCode
                 Case KeyArrowUp                                 'カーソルが上に移動する
                     If i > 0 Then
                         ' If no displayed card is found the loop finishes with n at 0, so focus
@@ -1650,7 +1651,7 @@ Public Class HiEditor
             End If
         End If
 
-        Value = System.Configuration.ConfigurationSettings.AppSettings("TextReadKey")
+        Value = System.Configuration.ConfigurationSettings.AppSettings("ReadTextKey")
         If Value <> "" Then
             KeyCode = Keyname.GetKeyCode(Value)
             If KeyCode > 0 And KeyCode <= 26 Then
