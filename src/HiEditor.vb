@@ -976,7 +976,7 @@ Public Class HiEditor
             Me.Sign(CardIndex).BackgroundImage = MyImage
             Me.LastDeleteCardNo = CardIndex + 1
             CardIndex = CardIndex + 1
-        Loop Until CardIndex = MaxCounter - 1 Or CardLevel >= Cards(CardIndex).Level Or Me.TextCards(CardIndex).Enabled = True
+        Loop Until CardIndex = MaxCounter OrElse CardLevel >= Cards(CardIndex).Level OrElse Me.TextCards(CardIndex).Enabled = True
         RedrawOutlines(index)
     End Sub
 
