@@ -1072,11 +1072,11 @@ Public Class HiEditor
         Dim CurrentString As String = Me.TextCards(StartIndex).Text.Substring(0, TextSelection)
         NewString = Me.TextCards(StartIndex).Text.Substring(TextSelection)
         Cards(StartIndex).ParaText = New System.Text.StringBuilder
-        Cards(StartIndex).ParaText.Append(NewString)
-        Me.TextCards(StartIndex).Text = NewString
-        AddCard(StartIndex)
         Cards(StartIndex).ParaText.Append(CurrentString)
         Me.TextCards(StartIndex).Text = CurrentString
+        AddCard(StartIndex)
+        Cards(StartIndex + 1).ParaText.Append(NewString)
+        Me.TextCards(StartIndex + 1).Text = NewString
     End Sub
 #End Region
 
