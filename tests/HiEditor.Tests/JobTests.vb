@@ -6,5 +6,171 @@ Module JobTests
         Handle(f, "MenuItemNewFile_Click")
         Assert.Equal("1:", Outline(f))
         Assert.Equal("HiEditor 【新規】", f.Text)
+        Card(f, 0).Text = "kept"
+        Answer(Cancel)
+        Handle(f, "MenuItemNewFile_Click")
+        Assert.Equal("1:kept", Outline(f))
+    End Sub
+
+    Public Sub OpenReadsLevelsAndContinuationLines()
+        Dim f = OpenCards(".top", "..child", "more", "", "...deep", "..", ".next")
+        Assert.Equal("1:top 2:child" & vbCrLf & "more" & vbCrLf & " 3:deep 2: 1:next", Outline(f))
+        Assert.Equal("HiEditor 【" & CStr(Field(f, "strFileName")) & "】", f.Text)
+    End Sub
+
+    Public Sub OpenRefusesWhatIsNotACardFile()
+        Dim f = OpenCards("no card line", "at all")
+        Assert.EndsWith("cards.hedはカードファイルではありません。編集できません。", Shown.Last())
+        f = OpenCards("", ".a")
+        Assert.Equal("エラー:最初の行が空行です。カードファイルではありません。処理を中止します。", Shown.Last())
+        Answer(Cancel)
+        Handle(f, "MenuItemFileOpen_Click")
+        Assert.Equal("注意:ファイルを開く処理を中断しました。", Shown.Last())
+        Assert.Equal("", Outline(f))
+    End Sub
+
+    Public Sub CloseClearsTheOutline()
+        Dim f = OpenCards(".a", "..b")
+        Answer(Cancel)
+        Handle(f, "MenuItemFileClose_Click")
+        Assert.Equal("1:a 2:b", Outline(f))
+        Handle(f, "MenuItemFileClose_Click")
+        Assert.Equal("", Outline(f))
+        Assert.Equal("HiEditor", f.Text)
+        Assert.Equal("編集終了確認:保存しないで閉じても良いですか？", Shown.Last())
+    End Sub
+
+    Public Sub SaveWritesDotForm()
+        Dim f = OpenCards(".a", "..b")
+        Dim file = CStr(Field(f, "strFileName"))
+        Card(f, 1).Text = "b2"
+        Handle(f, "MenuItemFileSave_Click")
+        Assert.Equal(":シリアルNoを登録しないと保存はできません。", Shown.Last())
+        Assert.Equal({".a", "..b"}, IO.File.ReadAllLines(file))
+        Register()
+        Handle(f, "MenuItemFileSave_Click")
+        Assert.Equal({".a", "..b2"}, IO.File.ReadAllLines(file, Text.Encoding.Default))
+        Handle(f, "MenuItemNewFile_Click")
+        Handle(f, "MenuItemFileSave_Click")
+        Assert.Equal("注意:新規ファイルです。名前を付けて保存してください。", Shown.Last())
+    End Sub
+
+    Public Sub SaveAsWritesTheChosenFile()
+        Dim f = NewEditor()
+        Register()
+        Handle(f, "MenuItemNewFile_Click")
+        Card(f, 0).Text = "first"
+        Dim file = Path.Combine(TempDir(), "saved.hed")
+        CType(Field(f, "SaveFileDialogText"), SaveFileDialog).FileName = file
+        Handle(f, "MenuNewFileSave_Click")
+        Assert.Equal({".first"}, IO.File.ReadAllLines(file, Text.Encoding.Default))
+        Assert.Equal("HiEditor 【" & file & "】", f.Text)
+    End Sub
+
+    Public Sub ExportWritesEachFormat()
+        Dim f = OpenCards(".a", "..b")
+        Dim stem = CStr(Field(f, "strFileName")).Replace(".hed", "")
+        Register()
+        For Each choice In {"rdoPlainText", "rdoTabText", "rdoNumText"}
+            Answer(Sub(d)
+                       CType(d.Controls(choice), RadioButton).Checked = True
+                       Ok(d)
+                   End Sub)
+            Handle(f, "MenuItemWrite_Click")
+        Next
+        Assert.Equal({"a", "b"}, IO.File.ReadAllLines(stem & ".ptxt"))
+        Assert.Equal({vbTab & "a", vbTab & vbTab & "b"}, IO.File.ReadAllLines(stem & ".tab"))
+        Assert.Equal({vbTab & "a", vbTab & vbTab & "b"}, IO.File.ReadAllLines(stem & ".num"))
+        Dim before = Directory.GetFiles(Path.GetDirectoryName(stem)).Length
+        Answer(Cancel)
+        Handle(f, "MenuItemWrite_Click")
+        Assert.Equal(":書き出しを中止しました。", Shown.Last())
+        Assert.Equal(before, Directory.GetFiles(Path.GetDirectoryName(stem)).Length)
+        Handle(f, "MenuItemFileClose_Click")
+        Handle(f, "MenuItemWrite_Click")
+        Assert.Equal(":書き出すテキストがありません。", Shown.Last())
+    End Sub
+
+    Public Sub EndAsksThenCloses()
+        Dim f = NewEditor()
+        Answer(Cancel)
+        Handle(f, "MenuItemEnd_Click")
+        Assert.True(f.Visible)
+        Handle(f, "MenuItemEnd_Click")
+        Assert.Equal("確認:終了しても良いですか？", Shown.Last())
+        Assert.False(f.Visible)
+    End Sub
+
+    Public Sub ClosingOffersARegisteredUserASave()
+        Dim f = OpenCards(".a")
+        Dim file = CStr(Field(f, "strFileName"))
+        Card(f, 0).Text = "changed"
+        Register()
+        f.Close()
+        Application.DoEvents()
+        Assert.Contains("確認:ファイルを保存しますか？", Shown)
+        Assert.Equal({".changed"}, IO.File.ReadAllLines(file))
+    End Sub
+
+    Public Sub EnvEditWritesTheConfigOnlyWhenSet()
+        Dim f = NewEditor()
+        Dim config = Path.Combine(Application.StartupPath, "HiEditor.exe.config")
+        Dim original = IO.File.ReadAllText(config)
+        Try
+            Answer(EditKeyThen("cmdCancel"))
+            Handle(f, "EnvEdit_Click")
+            Assert.Equal(original, IO.File.ReadAllText(config))
+            Answer(EditKeyThen("cmdPerform"))
+            Handle(f, "EnvEdit_Click")
+            Assert.Contains("<add key=""EditKey"" value=""Ctrl_w"" />", IO.File.ReadAllText(config))
+            Assert.Contains("<add key=""IndentSpace"" value=""20"" />", IO.File.ReadAllText(config))
+        Finally
+            IO.File.WriteAllText(config, original)
+        End Try
+    End Sub
+
+    ''' <summary>In the EnvEdit grid, sets EditKey (the first row) to Ctrl_w, then presses button.</summary>
+    Private Function EditKeyThen(button As String) As Action(Of Form)
+        Return Sub(d)
+                   CType(CType(d.Controls("dgVlueSet"), DataGrid).DataSource, Data.DataTable).Rows(0)("value") = "Ctrl_w"
+                   CType(d.Controls(button), Button).PerformClick()
+               End Sub
+    End Function
+
+    Public Sub VersionDialogShowsTheVersion()
+        Dim f = NewEditor()
+        Dim text As String = Nothing
+        Answer(Sub(d)
+                   text = d.Controls("lblVersion").Text
+                   Ok(d)
+               End Sub)
+        Handle(f, "MenuItemVersion_Click")
+        Assert.Equal("バージョン情報:", Shown.Single())
+        Assert.Equal("バージョン " & Application.ProductVersion, text)
+    End Sub
+
+    Public Sub KeyHelpShowsTheConfiguredKeys()
+        Dim f = NewEditor()
+        Dim labels As String = Nothing
+        Answer(Sub(d)
+                   labels = d.Controls("lblEditKey").Text & " " & d.Controls("lblReadTextKey").Text
+                   CType(d.Controls("cmdClose"), Button).PerformClick()
+               End Sub)
+        WithSetting("ReadTextKey", "Ctrl_b", Sub() Handle(f, "MenuItemShortCutKeyHelp_Click"))
+        Assert.Equal("Ctrl＋e Ctrl＋b", labels)
+    End Sub
+
+    Public Sub RegistRefusesASerialAndKeepsSavingClosed()
+        Dim f = NewEditor()
+        Answer(Sub(d)
+                   d.Controls("txtSerialNo").Text = "ABCD-1234"
+                   Ok(d)
+                   Cancel(d)
+               End Sub)
+        Handle(f, "MenuItem4_Click")
+        Assert.Equal({"ユーザ登録:", "ユーザ登録:シリアルNoが正しくありません。"}, Shown)
+        Assert.False(CType(Field(f, "MenuItemFileSave"), MenuItem).Enabled)
+        Assert.False(CType(Field(f, "MenuNewFileSave"), MenuItem).Enabled)
+        Assert.False(CType(Field(f, "MenuItemWrite"), MenuItem).Enabled)
     End Sub
 End Module

@@ -5,6 +5,7 @@ Imports System.Reflection
 Module Program
     Private ReadOnly Answers As New Queue(Of Action(Of Form))
     Private ReadOnly Answered As New HashSet(Of Form)
+    Private ReadOnly Dialogs As New HashSet(Of Form)
     ''' <summary>Title and message of each dialog answered, in order.</summary>
     Public ReadOnly Shown As New List(Of String)
     Public ReadOnly Ok As Action(Of Form) = Sub(d) CType(d.AcceptButton, Button).PerformClick()
@@ -25,7 +26,9 @@ Module Program
                     failed += 1
                     Console.WriteLine("FAIL " & t.Name & "." & m.Name & ": " & ex.InnerException.ToString())
                 End Try
-                For Each f In Application.OpenForms.Cast(Of Form).ToList() : f.Dispose() : Next
+                ' Dialogs first: Mono fails when a dialog is finalized after the window that owned it.
+                For Each f In Dialogs.Concat(Application.OpenForms.Cast(Of Form)).ToList() : f.Dispose() : Next
+                Dialogs.Clear()
             Next
         Next
         Console.WriteLine(passed & " passed, " & failed & " failed")
@@ -41,9 +44,15 @@ Module Program
         For Each d In Application.OpenForms.Cast(Of Form).ToList()
             If TypeOf d Is HiEditor OrElse Not d.Visible OrElse Answered.Contains(d) Then Continue For
             Answered.Add(d)
+            Dialogs.Add(d)
             Dim text = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Shown.Add(d.Text & ":" & If(text Is Nothing, "", CStr(text.GetValue(d))))
-            If Answers.Count > 0 Then Answers.Dequeue()(d) Else Ok(d)
+            ' Run later from the dialog's own loop: a dialog that this opens is then answered too.
+            Dim act = If(Answers.Count > 0, Answers.Dequeue(), Ok)
+            d.BeginInvoke(New MethodInvoker(Sub()
+                                                act(d)
+                                                Answered.Remove(d) ' Mono shows a file dialog's form again
+                                            End Sub))
         Next
     End Sub
 
@@ -56,17 +65,19 @@ Module Program
     End Function
 
     ''' <summary>Calls one of the form's own (private) handlers by name.</summary>
-    Sub Handle(f As Form, name As String, Optional e As EventArgs = Nothing)
+    Sub Handle(f As Form, name As String, Optional e As EventArgs = Nothing, Optional sender As Object = Nothing)
         Try
-            f.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(f, {f, If(e, EventArgs.Empty)})
+            f.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {If(sender, f), If(e, EventArgs.Empty)})
         Catch ex As TargetInvocationException
             Throw ex.InnerException
         End Try
         Application.DoEvents()
     End Sub
 
+    ''' <summary>A private field of the form; a WithEvents one is stored under "_" and its name.</summary>
     Function Field(f As Object, name As String) As Object
-        Return f.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Return If(f.GetType().GetField(name, flags), f.GetType().GetField("_" & name, flags)).GetValue(f)
     End Function
 
     ''' <summary>Ctrl plus a letter, as the form sees it: KeyDown, then the control character.</summary>
@@ -109,4 +120,32 @@ Module Program
         Handle(f, "MenuItemFileOpen_Click")
         Return f
     End Function
+End Module
+
+Module Settings
+    ''' <summary>Lets a test save, as a registered user may. Only the tests set this.</summary>
+    Sub Register()
+        GetType(HiEditor).Assembly.GetType("HiEditor.Common").GetField("RunMode").SetValue(Nothing, True)
+    End Sub
+
+    ''' <summary>Runs body with one appSettings value changed in this exe's config file.</summary>
+    Sub WithSetting(key As String, value As String, body As Action)
+        Dim config = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
+        Dim original = IO.File.ReadAllText(config)
+        IO.File.WriteAllText(config, Text.RegularExpressions.Regex.Replace(original, "(key=""" & key & """ value="")[^""]*", "${1}" & value))
+        ReloadConfig()
+        Try
+            body()
+        Finally
+            IO.File.WriteAllText(config, original)
+            ReloadConfig()
+        End Try
+    End Sub
+
+    ' Mono ignores RefreshSection; dropping its cached configuration makes it read the file again.
+    Private Sub ReloadConfig()
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
+        Dim system = GetType(Configuration.ConfigurationManager).GetField("configSystem", flags).GetValue(Nothing)
+        system.GetType().GetField("cfg", flags).SetValue(system, Nothing)
+    End Sub
 End Module
