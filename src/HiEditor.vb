@@ -247,6 +247,9 @@ Public Class HiEditor
                     End If
                     FileString = fr.ReadLine
                 Loop
+                ' The outline open until now is replaced, as in 閉じる.
+                Me.TextArea.Controls.Clear()
+                LastDeleteCardNo = 0
                 Make_TextCards(CInt(MaxCounter), Cards)
             Else
                 MessageBox.Show("最初の行が空行です。カードファイルではありません。処理を中止します。", "エラー", MessageBoxButtons.OK)
