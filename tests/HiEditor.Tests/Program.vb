@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ' Runs every Public Shared Sub of the *Tests modules against the real HiEditor form, and answers
 ' the modal dialogs that the program's handlers open (see ../shared/TESTING.md).
 Module Program
@@ -144,7 +142,7 @@ Module Settings
 
     ' Mono ignores RefreshSection; dropping its cached configuration makes it read the file again.
     Private Sub ReloadConfig()
-        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
         Dim system = GetType(Configuration.ConfigurationManager).GetField("configSystem", flags).GetValue(Nothing)
         system.GetType().GetField("cfg", flags).SetValue(system, Nothing)
     End Sub
