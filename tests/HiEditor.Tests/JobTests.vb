@@ -16,10 +16,7 @@ Module JobTests
         Dim f = OpenCards(".top", "..child", "more", "", "...deep", "..", ".next")
         Assert.Equal("1:top 2:child" & vbCrLf & "more" & vbCrLf & " 3:deep 2: 1:next", Outline(f))
         Assert.Equal("HiEditor 【" & CStr(Field(f, "strFileName")) & "】", f.Text)
-        Dim other = Path.Combine(TempDir(), "other.hed")
-        IO.File.WriteAllLines(other, {".x"})
-        CType(Field(f, "OpenFileDialogText"), OpenFileDialog).FileName = other
-        Handle(f, "MenuItemFileOpen_Click")
+        OpenInto(f, ".x")
         Assert.Equal("1:x", Outline(f))
     End Sub
 

@@ -111,7 +111,10 @@ Module Program
 
     ''' <summary>Opens a card file with these lines through ファイル → 開く.</summary>
     Function OpenCards(ParamArray lines As String()) As HiEditor
-        Dim f = NewEditor()
+        Return OpenInto(NewEditor(), lines)
+    End Function
+
+    Function OpenInto(f As HiEditor, ParamArray lines As String()) As HiEditor
         Dim file = Path.Combine(TempDir(), "cards.hed")
         IO.File.WriteAllLines(file, lines, Text.Encoding.Default)
         CType(Field(f, "OpenFileDialogText"), OpenFileDialog).FileName = file
