@@ -166,11 +166,13 @@ Public Class HiEditor
         ' CStr of a DialogResult gives its number as text. vbCancel is 2, the same as
         ' DialogResult.Cancel.
         retVal = CStr(Me.OpenFileDialogText.ShowDialog)
-        strFileName = Me.OpenFileDialogText.FileName
+        ' The open outline keeps its name, count and cards until the chosen file is accepted.
+        Dim OpenFileName As String = Me.OpenFileDialogText.FileName
+        Dim CardCount As Long
         strBuffer = New System.Text.StringBuilder
         ' In Visual Basic an empty string compares equal to Nothing, so an empty file name also
         ' stops here.
-        If strFileName = Nothing Or CDbl(retVal) = vbCancel Then
+        If OpenFileName = Nothing Or CDbl(retVal) = vbCancel Then
             MessageBox.Show("ファイルを開く処理を中断しました。", "注意")
             Exit Sub
         End If
@@ -179,18 +181,17 @@ Public Class HiEditor
         Try
             ' First pass only counts card lines (those starting with ".") so that Cards can be
             ' sized once. A count of 0 rejects the file.
-            MaxCounter = 0
+            CardCount = 0
             ' Reading and writing both use the system default ANSI code page, so a file
             ' round-trips on the same system.
-            fr = New IO.StreamReader(strFileName, System.Text.Encoding.Default)
+            fr = New IO.StreamReader(OpenFileName, System.Text.Encoding.Default)
             FileString = fr.ReadLine
             Do Until FileString Is Nothing
                 If FileString.Length >= 1 Then
-                    If FileString.Substring(0, 1) = "." Then MaxCounter += 1
+                    If FileString.Substring(0, 1) = "." Then CardCount += 1
                 End If
                 FileString = fr.ReadLine
             Loop
-            Me.Text = "HiEditor 【" & strFileName & "】"
         Catch ex As Exception
             MessageBox.Show("予期しないエラーが発生しました。詳細＝" & ex.ToString)
             Exit Sub
@@ -199,22 +200,22 @@ Public Class HiEditor
             fr = Nothing
         End Try
 
-        If MaxCounter = 0 Then
-            MessageBox.Show(strFileName & "はカードファイルではありません。編集できません。", "エラー", MessageBoxButtons.OK)
+        If CardCount = 0 Then
+            MessageBox.Show(OpenFileName & "はカードファイルではありません。編集できません。", "エラー", MessageBoxButtons.OK)
             Exit Sub
         End If
 
-        Cards = Nothing
-        ReDim Cards(CInt(MaxCounter - 1))
-
         Try
-            fr = New IO.StreamReader(strFileName, System.Text.Encoding.Default)
+            fr = New IO.StreamReader(OpenFileName, System.Text.Encoding.Default)
             FileString = fr.ReadLine
             Dim CardIndex As Long = 0
             Dim intCounter As Long = 0
             ' Comparing with Nothing also matches "", so an empty file and an empty first line
             ' both take the error branch.
             If FileString <> Nothing Then
+                MaxCounter = CardCount
+                Cards = Nothing
+                ReDim Cards(CInt(MaxCounter - 1))
                 Cards(CardIndex).ParaText = New System.Text.StringBuilder
                 ' The first line always becomes card 0 at level 1, with one leading character
                 ' dropped. The file is expected to start with a single-dot card line.
@@ -250,6 +251,8 @@ Public Class HiEditor
                 ' The outline open until now is replaced, as in 閉じる.
                 Me.TextArea.Controls.Clear()
                 LastDeleteCardNo = 0
+                strFileName = OpenFileName
+                Me.Text = "HiEditor 【" & strFileName & "】"
                 Make_TextCards(CInt(MaxCounter), Cards)
             Else
                 MessageBox.Show("最初の行が空行です。カードファイルではありません。処理を中止します。", "エラー", MessageBoxButtons.OK)
@@ -1152,9 +1155,9 @@ Public Class HiEditor
 
             Me.SaveFileDialogText.AddExtension = True
             Me.SaveFileDialogText.DefaultExt = ".hed"
-            Me.SaveFileDialogText.ShowDialog()
+            Dim retVal As DialogResult = Me.SaveFileDialogText.ShowDialog()
             newFileName = Me.SaveFileDialogText.FileName
-            If newFileName = Nothing Then
+            If newFileName = Nothing Or retVal = DialogResult.Cancel Then
                 MessageBox.Show("新しいファイル名が指定されていません。")
                 Exit Sub
             End If
@@ -1357,7 +1360,11 @@ Public Class HiEditor
         ' Saving is offered only when cards are open and the program is registered.
         If EditOn = True And RunMode = True Then
             If MessageBox.Show("ファイルを保存しますか？", "確認", MessageBoxButtons.YesNo) = DialogResult.Yes Then
-                CardsWrite(strFileName, FormatStyle.DotText)
+                If strFileName = Nothing Then
+                    MenuNewFileSave_Click(sender, e)
+                Else
+                    CardsWrite(strFileName, FormatStyle.DotText)
+                End If
             End If
         End If
     End Sub
@@ -1416,15 +1423,17 @@ Public Class HiEditor
     End Sub
 
     Private Sub MenuItemWrite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemWrite.Click
-        If EditOn = True Then
+        If EditOn = True And strFileName = Nothing Then
+            MessageBox.Show("新規ファイルです。名前を付けて保存してください。", "注意", MessageBoxButtons.OK)
+        ElseIf EditOn = True Then
             Dim SelectFormat As New SelectFormat
             SelectFormat.ShowDialog()
             ' The dialog leaving DotText is treated as a cancel, so export never overwrites the
             ' card file itself.
             If WriteFormatStyle <> FormatStyle.DotText Then
-                ' The name is cut at its first "." and CardsWrite adds the export extension.
+                ' The name is cut at its last "." and CardsWrite adds the export extension.
                 ' Example: "notes.hed" exported as tab text becomes "notes.tab".
-                Me.CardsWrite(strFileName.Substring(0, strFileName.IndexOf(".")), WriteFormatStyle)
+                Me.CardsWrite(strFileName.Substring(0, strFileName.LastIndexOf(".")), WriteFormatStyle)
             Else
                 MessageBox.Show("書き出しを中止しました。")
             End If

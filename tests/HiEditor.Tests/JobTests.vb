@@ -21,14 +21,17 @@ Module JobTests
     End Sub
 
     Public Sub OpenRefusesWhatIsNotACardFile()
-        Dim f = OpenCards("no card line", "at all")
+        Dim f = OpenCards(".kept")
+        Dim kept = {Field(f, "strFileName"), f.Text, Field(f, "MaxCounter"), Field(f, "Cards")}
+        OpenInto(f, "no card line", "at all")
         Assert.EndsWith("cards.hedはカードファイルではありません。編集できません。", Shown.Last())
-        f = OpenCards("", ".a")
+        OpenInto(f, "", ".a")
         Assert.Equal("エラー:最初の行が空行です。カードファイルではありません。処理を中止します。", Shown.Last())
         Answer(Cancel)
         Handle(f, "MenuItemFileOpen_Click")
         Assert.Equal("注意:ファイルを開く処理を中断しました。", Shown.Last())
-        Assert.Equal("", Outline(f))
+        Assert.Equal("1:kept", Outline(f))
+        Assert.Equal(kept, {Field(f, "strFileName"), f.Text, Field(f, "MaxCounter"), Field(f, "Cards")})
     End Sub
 
     Public Sub CloseClearsTheOutline()
@@ -67,6 +70,12 @@ Module JobTests
         Handle(f, "MenuNewFileSave_Click")
         Assert.Equal({".first"}, IO.File.ReadAllLines(file, Text.Encoding.Default))
         Assert.Equal("HiEditor 【" & file & "】", f.Text)
+        Handle(f, "MenuItemNewFile_Click")
+        Card(f, 0).Text = "second"
+        Answer(Cancel)
+        Handle(f, "MenuNewFileSave_Click")
+        Assert.Equal(":新しいファイル名が指定されていません。", Shown.Last())
+        Assert.Equal({".first"}, IO.File.ReadAllLines(file, Text.Encoding.Default))
     End Sub
 
     Public Sub ExportWritesEachFormat()
@@ -91,6 +100,9 @@ Module JobTests
         Handle(f, "MenuItemFileClose_Click")
         Handle(f, "MenuItemWrite_Click")
         Assert.Equal(":書き出すテキストがありません。", Shown.Last())
+        Handle(f, "MenuItemNewFile_Click")
+        Handle(f, "MenuItemWrite_Click")
+        Assert.Equal("注意:新規ファイルです。名前を付けて保存してください。", Shown.Last())
     End Sub
 
     Public Sub EndAsksThenCloses()
@@ -112,6 +124,15 @@ Module JobTests
         Application.DoEvents()
         Assert.Contains("確認:ファイルを保存しますか？", Shown)
         Assert.Equal({".changed"}, IO.File.ReadAllLines(file))
+        f = NewEditor()
+        Register()
+        Handle(f, "MenuItemNewFile_Click")
+        Card(f, 0).Text = "new"
+        file = Path.Combine(TempDir(), "new.hed")
+        CType(Field(f, "SaveFileDialogText"), SaveFileDialog).FileName = file
+        f.Close()
+        Application.DoEvents()
+        Assert.Equal({".new"}, IO.File.ReadAllLines(file))
     End Sub
 
     Public Sub EnvEditWritesTheConfigOnlyWhenSet()

@@ -102,9 +102,9 @@ Module Program
         Return CType(Area(f).Controls(index.ToString()), TextBox)
     End Function
 
-    ''' <summary>A new empty folder for the files one test makes.</summary>
+    ''' <summary>A new empty folder for the files one test makes; its name holds a "." as a folder's may.</summary>
     Function TempDir() As String
-        Dim d = Path.Combine(Path.GetTempPath(), "hieditortest" & Guid.NewGuid().ToString("N"))
+        Dim d = Path.Combine(Path.GetTempPath(), "hieditor.test" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(d)
         Return d
     End Function
