@@ -162,14 +162,17 @@ Module JobTests
 
     Public Sub VersionDialogShowsTheVersion()
         Dim f = NewEditor()
-        Dim text As String = Nothing
+        Dim label As Control = Nothing
         Answer(Sub(d)
-                   text = d.Controls("lblVersion").Text
+                   label = d.Controls("lblVersion")
                    Ok(d)
                End Sub)
         Handle(f, "MenuItemVersion_Click")
         Assert.Equal("バージョン情報:", Shown.Single())
-        Assert.Equal("バージョン " & Application.ProductVersion, text)
+        Dim version = GetType(HiEditor).Assembly.GetCustomAttribute(Of AssemblyInformationalVersionAttribute)().InformationalVersion
+        Assert.Equal("バージョン " & version, label.Text)
+        ' The label holds one line: a longer text is cut off.
+        Assert.InRange(TextRenderer.MeasureText(label.Text, label.Font).Width, 1, label.Width)
     End Sub
 
     Public Sub KeyHelpShowsTheConfiguredKeys()
