@@ -442,7 +442,7 @@ Public Class HiEditor
                         Me.TextCards(i).Height = Me.TextHeight
                         Me.TextCards(i).ScrollBars = ScrollBars.None
                         Me.TextCards(i).Select(0, 0)
-                        Me.Sign(i).Height = Me.SpaceLength
+                        Me.Sign(i).Height = Me.TextHeight
                     End If
                     RedrawOutlines(i)
                     e.Handled = True

@@ -5,13 +5,17 @@ Module KeyTests
     End Function
 
     Public Sub EditKeyTogglesTheEditSize()
-        Dim f = OpenCards(".a", ".b")
-        CtrlKey(f, "e"c)
-        Assert.Equal(200, Card(f, 0).Height)
-        Assert.Equal(200, Card(f, 1).Top)
-        CtrlKey(f, "e"c)
-        Assert.Equal(20, Card(f, 0).Height)
-        Assert.Equal(20, Card(f, 1).Top)
+        WithSetting("IndentSpace", "40",
+            Sub()
+                Dim f = OpenCards(".a", ".b")
+                CtrlKey(f, "e"c)
+                Assert.Equal(200, Card(f, 0).Height)
+                Assert.Equal(200, Card(f, 1).Top)
+                CtrlKey(f, "e"c)
+                Assert.Equal(20, Card(f, 0).Height)
+                Assert.Equal(20, Card(f, 1).Top)
+                Assert.Equal(20, Area(f).Controls("S0").Height)
+            End Sub)
     End Sub
 
     Public Sub InsertAddsABlankCardBelow()
