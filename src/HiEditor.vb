@@ -564,6 +564,7 @@ Public Class HiEditor
                             Index += 1
                             Cards(CInt(n)).SEQ = Index
                         Next
+                        RenumberDeleteChain()
 
                         ' Walks the permutation cycle that starts at slot NextCard. Each step puts
                         ' the held card, text box and label into slot SEQ-1, renames the controls
@@ -624,6 +625,7 @@ Public Class HiEditor
                             Index += 1
                             Cards(CInt(n)).SEQ = Index
                         Next
+                        RenumberDeleteChain()
 
                         NextCard2 = Cards(CInt(i))
                         NextTextCards = TextCards(CInt(i))
@@ -1019,6 +1021,7 @@ Public Class HiEditor
             Cards(i).Level = Cards(i - 1).Level
             Cards(i).ParaText = New System.Text.StringBuilder
             Cards(i).ParaText.Append(Cards(i - 1).ParaText.ToString)
+            Cards(i).DeleteSeq = Cards(i - 1).DeleteSeq
             Sign(i).Size = Sign(i - 1).Size
             Sign(i).BackColor = Sign(i - 1).BackColor
             Sign(i).BackgroundImage = Sign(i - 1).BackgroundImage
@@ -1035,6 +1038,11 @@ Public Class HiEditor
             TextCards(i).BackColor = Me.TextBackColor
             TextCards(i).Multiline = True
         Next
+        ' The delete chain numbers slots from 1, so a number past index+1 follows its card down.
+        For i = 0 To CInt(MaxCounter - 1)
+            If Cards(i).DeleteSeq > index + 1 Then Cards(i).DeleteSeq += 1
+        Next
+        If Me.LastDeleteCardNo > index + 1 Then Me.LastDeleteCardNo += 1
         Cards(index + 1).Enabled = True
         Cards(index + 1).Display = True
         Cards(index + 1).ParaText = New System.Text.StringBuilder
@@ -1190,6 +1198,7 @@ Public Class HiEditor
         Sign = Nothing
         EditOn = False
         strFileName = Nothing
+        LastDeleteCardNo = 0
         DrawOn = True
         ' The single blank level 1 card is the whole new outline.
         MaxCounter = 1  'Level1が名前の入っていないカードのブランクカードとなる
@@ -1283,6 +1292,18 @@ Public Class HiEditor
             GetLastCardIndex = GetLastCardIndex - 1
         End If
     End Function
+
+    ''' <summary>
+    ''' The delete chain numbers slots from 1. Once SEQ holds each card's new slot, and before the
+    ''' cards are moved, each number is changed to the new slot of the card it names.
+    ''' </summary>
+    Private Sub RenumberDeleteChain()
+        Dim n As Integer
+        For n = 0 To CInt(MaxCounter - 1)
+            If Cards(n).DeleteSeq > 0 Then Cards(n).DeleteSeq = CInt(Cards(Cards(n).DeleteSeq - 1).SEQ)
+        Next
+        If LastDeleteCardNo > 0 Then LastDeleteCardNo = CInt(Cards(LastDeleteCardNo - 1).SEQ)
+    End Sub
 
     Private Sub MenuItemShortCutKeyHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemShortCutKeyHelp.Click
         Dim shortcutkeyhelp As New KeyHelp

@@ -41,6 +41,30 @@ Module KeyTests
         Assert.Equal("1:a 1:b 1:c", Outline(f))
         CtrlKey(f, "y"c)
         Assert.Equal("注意:削除されたカードはありません。", Shown.Last())
+        ' A card inserted above a deleted one, or moved past it, leaves it to be restored.
+        Card(f, 1).Focus()
+        CtrlKey(f, "d"c)
+        Card(f, 0).Focus()
+        CtrlKey(f, "i"c)
+        CtrlKey(f, "y"c)
+        Assert.Equal("1:a 1: 1:b 1:c", Outline(f))
+        CtrlKey(f, "d"c)
+        Card(f, 0).Focus()
+        KeyDown(f, Keys.Control Or Keys.Down)
+        CtrlKey(f, "y"c)
+        Assert.Equal("1: 1:b 1:a 1:c", Outline(f))
+        CtrlKey(f, "d"c)
+        Card(f, 2).Focus()
+        KeyDown(f, Keys.Control Or Keys.Up)
+        CtrlKey(f, "y"c)
+        Assert.Equal("1:a 1: 1:b 1:c", Outline(f))
+        ' A new or opened outline has nothing to restore.
+        For Each start As Action In {Sub() Handle(f, "MenuItemNewFile_Click"), Sub() OpenInto(f, ".x")}
+            CtrlKey(f, "d"c)
+            start()
+            CtrlKey(f, "y"c)
+            Assert.Equal("注意:削除されたカードはありません。", Shown.Last())
+        Next
     End Sub
 
     Public Sub DeletingACollapsedCardTakesItsHiddenChildren()
