@@ -600,8 +600,8 @@ Public Class HiEditor
                     e.Handled = True
 
                 Case KeyArrowDown                               'カードを下に移動する
-                    ' Needs at least one card below.
-                    If i >= 0 And i < MaxCounter - 1 Then
+                    ' Needs a displayed card below; GetNextCardIndex gives 0 when there is none.
+                    If i >= 0 And i < MaxCounter - 1 AndAlso GetNextCardIndex(CInt(i), Direct.Down) > i Then
                         Dim NextCard As Long = GetNextCardIndex(CInt(i), Direct.Down)
                         Dim LastCard As Long = GetLastCardIndex(CInt(NextCard))
                         Dim Y As Integer = Sign(CInt(i)).Location.Y

@@ -162,6 +162,10 @@ Module KeyTests
         KeyDown(f, Keys.Control Or Keys.Down)
         KeyDown(f, Keys.Control Or Keys.Down)
         Assert.Equal("1:a 1:c 1:b", Outline(f))
+        ' Only its hidden child is below b: nothing moves.
+        KeyDown(f, Keys.Control Or Keys.Down)
+        Assert.Equal("1:a 1:c 1:b", Outline(f))
+        Assert.Equal("2", Focused(f))
         CtrlKey(f, "z"c)
         Assert.Equal("1:a 1:c 1:b 2:b1", Outline(f))
     End Sub
