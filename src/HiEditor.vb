@@ -196,7 +196,7 @@ Public Class HiEditor
             MessageBox.Show("予期しないエラーが発生しました。詳細＝" & ex.ToString)
             Exit Sub
         Finally
-            fr.Close()
+            If Not fr Is Nothing Then fr.Close()
             fr = Nothing
         End Try
 
@@ -264,7 +264,7 @@ Public Class HiEditor
             MessageBox.Show("ERROR=" & ex.ToString)
             Exit Sub
         Finally
-            fr.Close()
+            If Not fr Is Nothing Then fr.Close()
         End Try
 
     End Sub
@@ -1138,6 +1138,7 @@ Public Class HiEditor
             Cards = Nothing
             TextCards = Nothing
             Sign = Nothing
+            MaxCounter = 0
             EditOn = False
             strFileName = Nothing
             LastDeleteCardNo = 0
@@ -1383,6 +1384,8 @@ Public Class HiEditor
             If MessageBox.Show("ファイルを保存しますか？", "確認", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                 If strFileName = Nothing Then
                     MenuNewFileSave_Click(sender, e)
+                    ' Without a name the outline is not saved, so the window stays open.
+                    If strFileName = Nothing Then e.Cancel = True
                 Else
                     CardsWrite(strFileName, FormatStyle.DotText)
                 End If
@@ -1436,10 +1439,12 @@ Public Class HiEditor
             Next
         Catch ex As Exception
             MessageBox.Show("ERROR=" & ex.ToString)
+            Exit Sub
         Finally
-            fw.Close()
-            MessageBox.Show("＜" & strFileName & "＞ファイルを保存しました。")
+            If Not fw Is Nothing Then fw.Close()
+            fw = Nothing
         End Try
+        MessageBox.Show("＜" & strFileName & "＞ファイルを保存しました。")
 
     End Sub
 
@@ -1452,9 +1457,9 @@ Public Class HiEditor
             ' The dialog leaving DotText is treated as a cancel, so export never overwrites the
             ' card file itself.
             If WriteFormatStyle <> FormatStyle.DotText Then
-                ' The name is cut at its last "." and CardsWrite adds the export extension.
+                ' The name loses its extension, if any, and CardsWrite adds the export extension.
                 ' Example: "notes.hed" exported as tab text becomes "notes.tab".
-                Me.CardsWrite(strFileName.Substring(0, strFileName.LastIndexOf(".")), WriteFormatStyle)
+                Me.CardsWrite(IO.Path.ChangeExtension(strFileName, Nothing), WriteFormatStyle)
             Else
                 MessageBox.Show("書き出しを中止しました。")
             End If
@@ -1593,7 +1598,7 @@ Public Class HiEditor
             MessageBox.Show("予期しないエラーが発生しました。詳細＝" & ex.ToString)
             Exit Sub
         Finally
-            fr.Close()
+            If Not fr Is Nothing Then fr.Close()
             fr = Nothing
             RedrawSingleline(index)
         End Try

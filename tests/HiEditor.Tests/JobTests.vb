@@ -30,6 +30,13 @@ Module JobTests
         Answer(Cancel)
         Handle(f, "MenuItemFileOpen_Click")
         Assert.Equal("注意:ファイルを開く処理を中断しました。", Shown.Last())
+        Dim locked = CStr(Field(f, "strFileName"))
+        Dim g = NewEditor()
+        Using New FileStream(locked, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            CType(Field(g, "OpenFileDialogText"), OpenFileDialog).FileName = locked
+            Handle(g, "MenuItemFileOpen_Click")
+        End Using
+        Assert.StartsWith(":予期しないエラーが発生しました。", Shown.Last())
         Assert.Equal("1:kept", Outline(f))
         Assert.Equal(kept, {Field(f, "strFileName"), f.Text, Field(f, "MaxCounter"), Field(f, "Cards")})
     End Sub
@@ -55,6 +62,9 @@ Module JobTests
         Register()
         Handle(f, "MenuItemFileSave_Click")
         Assert.Equal({".a", "..b2"}, IO.File.ReadAllLines(file, Text.Encoding.Default))
+        Directory.Delete(Path.GetDirectoryName(file), True)
+        Handle(f, "MenuItemFileSave_Click")
+        Assert.StartsWith(":ERROR=System.IO.DirectoryNotFoundException", Shown.Last())
         Handle(f, "MenuItemNewFile_Click")
         Handle(f, "MenuItemFileSave_Click")
         Assert.Equal("注意:新規ファイルです。名前を付けて保存してください。", Shown.Last())
@@ -76,6 +86,11 @@ Module JobTests
         Handle(f, "MenuNewFileSave_Click")
         Assert.Equal(":新しいファイル名が指定されていません。", Shown.Last())
         Assert.Equal({".first"}, IO.File.ReadAllLines(file, Text.Encoding.Default))
+        ' After 閉じる there are no cards: an empty file, as at the start.
+        Handle(f, "MenuItemFileClose_Click")
+        Handle(f, "MenuNewFileSave_Click")
+        Assert.Equal(":＜" & file & "＞ファイルを保存しました。", Shown.Last())
+        Assert.Empty(IO.File.ReadAllLines(file, Text.Encoding.Default))
     End Sub
 
     Public Sub ExportWritesEachFormat()
@@ -97,6 +112,12 @@ Module JobTests
         Handle(f, "MenuItemWrite_Click")
         Assert.Equal(":書き出しを中止しました。", Shown.Last())
         Assert.Equal(before, Directory.GetFiles(Path.GetDirectoryName(stem)).Length)
+        Dim bare = Path.Combine(TempDir(), "cards")
+        IO.File.WriteAllLines(bare, {".a"})
+        CType(Field(f, "OpenFileDialogText"), OpenFileDialog).FileName = bare
+        Handle(f, "MenuItemFileOpen_Click")
+        Handle(f, "MenuItemWrite_Click")
+        Assert.Equal({"a"}, IO.File.ReadAllLines(bare & ".ptxt"))
         Handle(f, "MenuItemFileClose_Click")
         Handle(f, "MenuItemWrite_Click")
         Assert.Equal(":書き出すテキストがありません。", Shown.Last())
@@ -128,6 +149,10 @@ Module JobTests
         Register()
         Handle(f, "MenuItemNewFile_Click")
         Card(f, 0).Text = "new"
+        Answer(Ok, Cancel)
+        f.Close()
+        Application.DoEvents()
+        Assert.True(f.Visible)
         file = Path.Combine(TempDir(), "new.hed")
         CType(Field(f, "SaveFileDialogText"), SaveFileDialog).FileName = file
         f.Close()

@@ -141,6 +141,11 @@ Module KeyTests
                 Answer(Cancel)
                 CtrlKey(f, "b"c)
                 Assert.Equal("注意:テキスト・ファイルの読込み処理を中断しました。", Shown.Last())
+                Using New FileStream(text, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                    CType(Field(f, "OpenFileDialogText"), OpenFileDialog).FileName = text
+                    CtrlKey(f, "b"c)
+                End Using
+                Assert.StartsWith(":予期しないエラーが発生しました。", Shown.Last())
             End Sub)
     End Sub
 
