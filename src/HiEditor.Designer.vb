@@ -180,7 +180,7 @@ Partial Class HiEditor
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\src\vb\HiEditor\Manual.htm"
+        Me.HelpProvider1.HelpNamespace = Application.StartupPath & "\Manual.htm"
         '
         'HiEditor
         '

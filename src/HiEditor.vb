@@ -248,8 +248,11 @@ Public Class HiEditor
                     End If
                     FileString = fr.ReadLine
                 Loop
-                ' The outline open until now is replaced, as in 閉じる.
-                Me.TextArea.Controls.Clear()
+                ' The outline open until now is replaced, as in 閉じる. Disposing a card's
+                ' controls also takes them off the panel and frees their window handles.
+                Do While Me.TextArea.Controls.Count > 0
+                    Me.TextArea.Controls(0).Dispose()
+                Loop
                 LastDeleteCardNo = 0
                 strFileName = OpenFileName
                 Me.Text = "HiEditor 【" & strFileName & "】"
@@ -315,15 +318,15 @@ Public Class HiEditor
 
         Catch Win32Ex As System.ComponentModel.Win32Exception
 
-            ' Win32 error 2 is file not found and 5 is access denied. Both are only written to the
-            ' console, and other exception types are not caught here.
+            ' Win32 error 2 is file not found and 5 is access denied. Both are shown to the user,
+            ' and other exception types are not caught here.
             If Win32Ex.NativeErrorCode = EXE_NOT_FOUND Then
 
-                Console.WriteLine(Win32Ex.Message + ". Check the path.")
+                MessageBox.Show(Win32Ex.Message + ". Check the path.")
 
             ElseIf Win32Ex.NativeErrorCode = EXE_NOACCESS Then
 
-                Console.WriteLine(Win32Ex.Message + ". You do not have permission to print this file.")
+                MessageBox.Show(Win32Ex.Message + ". You do not have permission to print this file.")
 
             End If
         End Try
@@ -1134,7 +1137,9 @@ Public Class HiEditor
 
     Private Sub MenuItemFileClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItemFileClose.Click
         If MessageBox.Show("保存しないで閉じても良いですか？", "編集終了確認", MessageBoxButtons.OKCancel) = DialogResult.OK Then
-            Me.TextArea.Controls.Clear()
+            Do While Me.TextArea.Controls.Count > 0
+                Me.TextArea.Controls(0).Dispose()
+            Loop
             Cards = Nothing
             TextCards = Nothing
             Sign = Nothing
@@ -1193,7 +1198,9 @@ Public Class HiEditor
                 Exit Sub
             End If
         End If
-        Me.TextArea.Controls.Clear()
+        Do While Me.TextArea.Controls.Count > 0
+            Me.TextArea.Controls(0).Dispose()
+        Loop
         Cards = Nothing
         TextCards = Nothing
         Sign = Nothing
