@@ -657,12 +657,12 @@ Public Class HiEditor
 
                 Case KeyArrowLeft                                'カードを浅くする
                     ' The hidden cards directly after this one (its collapsed children) shift with
-                    ' it, up to the first displayed card. Deleted cards also have Display False,
-                    ' so they shift as well.
+                    ' it, up to the first displayed card. Deleted cards, which also have Display
+                    ' False, keep their level, so a restored card comes back as it was.
                     If Cards(CInt(i)).Level > Me.MinLevel Then
                         Cards(CInt(i)).Level -= 1
                         For n = i + 1 To MaxCounter - 1
-                            If Cards(CInt(n)).Display = False Then
+                            If Cards(CInt(n)).Display = False And Cards(CInt(n)).Enabled Then
                                 Cards(CInt(n)).Level -= 1
                                 Sign(CInt(n)).Text = CStr(Cards(CInt(n)).Level)
                             End If
@@ -676,7 +676,7 @@ Public Class HiEditor
                     If Cards(CInt(i)).Level < Me.MaxLevel Then
                         Cards(CInt(i)).Level += 1
                         For n = i + 1 To MaxCounter - 1
-                            If Cards(CInt(n)).Display = False Then
+                            If Cards(CInt(n)).Display = False And Cards(CInt(n)).Enabled Then
                                 Cards(CInt(n)).Level += 1
                                 Sign(CInt(n)).Text = CStr(Cards(CInt(n)).Level)
                             End If

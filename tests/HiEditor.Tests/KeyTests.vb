@@ -185,6 +185,19 @@ Module KeyTests
         KeyDown(f, Keys.Control Or Keys.Left)
         KeyDown(f, Keys.Control Or Keys.Left)
         Assert.Equal("1: 1:", Outline(f))
+        ' A deleted card after this one keeps its level for Ctrl+Y.
+        f = OpenCards(".a", "..b", ".c")
+        Card(f, 2).Focus()
+        CtrlKey(f, "d"c)
+        Card(f, 1).Focus()
+        KeyDown(f, Keys.Control Or Keys.Left)
+        CtrlKey(f, "y"c)
+        Assert.Equal("1:a 1:b 1:c", Outline(f))
+        CtrlKey(f, "d"c)
+        Card(f, 1).Focus()
+        KeyDown(f, Keys.Control Or Keys.Right)
+        CtrlKey(f, "y"c)
+        Assert.Equal("1:a 2:b 1:c", Outline(f))
     End Sub
 
     Public Sub CtrlDigitShowsLevelsDownToIt()
