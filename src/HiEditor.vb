@@ -248,11 +248,8 @@ Public Class HiEditor
                     End If
                     FileString = fr.ReadLine
                 Loop
-                ' The outline open until now is replaced, as in 閉じる. Disposing a card's
-                ' controls also takes them off the panel and frees their window handles.
-                Do While Me.TextArea.Controls.Count > 0
-                    Me.TextArea.Controls(0).Dispose()
-                Loop
+                ' The outline open until now is replaced, as in 閉じる.
+                DisposeCardControls()
                 LastDeleteCardNo = 0
                 strFileName = OpenFileName
                 Me.Text = "HiEditor 【" & strFileName & "】"
@@ -1135,11 +1132,19 @@ Public Class HiEditor
     End Sub
 #End Region
 
+    ''' <summary>
+    ''' Takes every card's text box and sign off the panel. Disposing them, not only clearing the
+    ''' panel, frees their window handles.
+    ''' </summary>
+    Private Sub DisposeCardControls()
+        Do While Me.TextArea.Controls.Count > 0
+            Me.TextArea.Controls(0).Dispose()
+        Loop
+    End Sub
+
     Private Sub MenuItemFileClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItemFileClose.Click
         If MessageBox.Show("保存しないで閉じても良いですか？", "編集終了確認", MessageBoxButtons.OKCancel) = DialogResult.OK Then
-            Do While Me.TextArea.Controls.Count > 0
-                Me.TextArea.Controls(0).Dispose()
-            Loop
+            DisposeCardControls()
             Cards = Nothing
             TextCards = Nothing
             Sign = Nothing
@@ -1198,9 +1203,7 @@ Public Class HiEditor
                 Exit Sub
             End If
         End If
-        Do While Me.TextArea.Controls.Count > 0
-            Me.TextArea.Controls(0).Dispose()
-        Loop
+        DisposeCardControls()
         Cards = Nothing
         TextCards = Nothing
         Sign = Nothing
