@@ -24,12 +24,12 @@ Partial Class HiEditor
     Friend WithEvents TextArea As System.Windows.Forms.Panel
     Friend WithEvents MenuNewFileSave As System.Windows.Forms.MenuItem
     Friend WithEvents EnvEdit As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemFileSeparator2 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemFileSeparator1 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemShortCutKeyHelp As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemWrite As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemBlank As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItemRegist As System.Windows.Forms.MenuItem
     Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
@@ -37,11 +37,11 @@ Partial Class HiEditor
         Me.MenuItemFile = New System.Windows.Forms.MenuItem()
         Me.MenuItemFileOpen = New System.Windows.Forms.MenuItem()
         Me.MenuItemNewFile = New System.Windows.Forms.MenuItem()
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem()
+        Me.MenuItemFileSeparator1 = New System.Windows.Forms.MenuItem()
         Me.MenuItemFileSave = New System.Windows.Forms.MenuItem()
         Me.MenuNewFileSave = New System.Windows.Forms.MenuItem()
         Me.MenuItemWrite = New System.Windows.Forms.MenuItem()
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem()
+        Me.MenuItemFileSeparator2 = New System.Windows.Forms.MenuItem()
         Me.MenuItemFileClose = New System.Windows.Forms.MenuItem()
         Me.MenuItemEnd = New System.Windows.Forms.MenuItem()
         Me.MenuItemTools = New System.Windows.Forms.MenuItem()
@@ -50,8 +50,8 @@ Partial Class HiEditor
         Me.MenuItemContents = New System.Windows.Forms.MenuItem()
         Me.MenuItemVersion = New System.Windows.Forms.MenuItem()
         Me.MenuItemShortCutKeyHelp = New System.Windows.Forms.MenuItem()
-        Me.MenuItem4 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem3 = New System.Windows.Forms.MenuItem()
+        Me.MenuItemRegist = New System.Windows.Forms.MenuItem()
+        Me.MenuItemBlank = New System.Windows.Forms.MenuItem()
         Me.OpenFileDialogText = New System.Windows.Forms.OpenFileDialog()
         Me.SaveFileDialogText = New System.Windows.Forms.SaveFileDialog()
         Me.TextArea = New System.Windows.Forms.Panel()
@@ -60,12 +60,12 @@ Partial Class HiEditor
         '
         'MainMenu
         '
-        Me.MainMenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItemFile, Me.MenuItemTools, Me.MenuItemHelp, Me.MenuItem3})
+        Me.MainMenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItemFile, Me.MenuItemTools, Me.MenuItemHelp, Me.MenuItemBlank})
         '
         'MenuItemFile
         '
         Me.MenuItemFile.Index = 0
-        Me.MenuItemFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItemFileOpen, Me.MenuItemNewFile, Me.MenuItem2, Me.MenuItemFileSave, Me.MenuNewFileSave, Me.MenuItemWrite, Me.MenuItem1, Me.MenuItemFileClose, Me.MenuItemEnd})
+        Me.MenuItemFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItemFileOpen, Me.MenuItemNewFile, Me.MenuItemFileSeparator1, Me.MenuItemFileSave, Me.MenuNewFileSave, Me.MenuItemWrite, Me.MenuItemFileSeparator2, Me.MenuItemFileClose, Me.MenuItemEnd})
         Me.MenuItemFile.Text = "ファイル"
         '
         'MenuItemFileOpen
@@ -80,10 +80,10 @@ Partial Class HiEditor
         Me.MenuItemNewFile.Shortcut = System.Windows.Forms.Shortcut.F2
         Me.MenuItemNewFile.Text = "新規"
         '
-        'MenuItem2
+        'MenuItemFileSeparator1
         '
-        Me.MenuItem2.Index = 2
-        Me.MenuItem2.Text = "-"
+        Me.MenuItemFileSeparator1.Index = 2
+        Me.MenuItemFileSeparator1.Text = "-"
         '
         'MenuItemFileSave
         '
@@ -103,10 +103,10 @@ Partial Class HiEditor
         Me.MenuItemWrite.Shortcut = System.Windows.Forms.Shortcut.F5
         Me.MenuItemWrite.Text = "書出し"
         '
-        'MenuItem1
+        'MenuItemFileSeparator2
         '
-        Me.MenuItem1.Index = 6
-        Me.MenuItem1.Text = "-"
+        Me.MenuItemFileSeparator2.Index = 6
+        Me.MenuItemFileSeparator2.Text = "-"
         '
         'MenuItemFileClose
         '
@@ -135,7 +135,7 @@ Partial Class HiEditor
         'MenuItemHelp
         '
         Me.MenuItemHelp.Index = 2
-        Me.MenuItemHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItemContents, Me.MenuItemVersion, Me.MenuItemShortCutKeyHelp, Me.MenuItem4})
+        Me.MenuItemHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItemContents, Me.MenuItemVersion, Me.MenuItemShortCutKeyHelp, Me.MenuItemRegist})
         Me.MenuItemHelp.Text = "Help"
         '
         'MenuItemContents
@@ -154,15 +154,15 @@ Partial Class HiEditor
         Me.MenuItemShortCutKeyHelp.Shortcut = System.Windows.Forms.Shortcut.F10
         Me.MenuItemShortCutKeyHelp.Text = "ショートカットキー"
         '
-        'MenuItem4
+        'MenuItemRegist
         '
-        Me.MenuItem4.Index = 3
-        Me.MenuItem4.Text = "ユーザ登録"
+        Me.MenuItemRegist.Index = 3
+        Me.MenuItemRegist.Text = "ユーザ登録"
         '
-        'MenuItem3
+        'MenuItemBlank
         '
-        Me.MenuItem3.Index = 3
-        Me.MenuItem3.Text = ""
+        Me.MenuItemBlank.Index = 3
+        Me.MenuItemBlank.Text = ""
         '
         'OpenFileDialogText
         '

@@ -1616,7 +1616,7 @@ Public Class HiEditor
     End Sub
 #End Region
 
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+    Private Sub MenuItemRegist_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemRegist.Click
         Dim Regist As New Regist
         Regist.ShowDialog()
         ' Menus are only enabled here; a failed registration leaves them as they were.

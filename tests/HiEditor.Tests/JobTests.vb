@@ -218,7 +218,7 @@ Module JobTests
                    Ok(d)
                    Cancel(d)
                End Sub)
-        Handle(f, "MenuItem4_Click")
+        Handle(f, "MenuItemRegist_Click")
         Assert.Equal({"ユーザ登録:", "ユーザ登録:シリアルNoが正しくありません。"}, Shown)
         Assert.False(CType(Field(f, "MenuItemFileSave"), MenuItem).Enabled)
         Assert.False(CType(Field(f, "MenuNewFileSave"), MenuItem).Enabled)
