@@ -797,26 +797,26 @@ Public Class HiEditor
             Dim topLocation As Long = Me.TextCards(i).Location.Y + Me.TextCards(i).Height
             StartFlg = False
             LastFlg = False
-            ' LastCardIndex is the level of the nearest collapsed child found so far, starting at
-            ' MaxLevel when there is none. Cards deeper than that child stay hidden, so opening a
+            ' CollapsedChildLevel is the level of the nearest collapsed child found so far, starting
+            ' at MaxLevel when there is none. Cards deeper than that child stay hidden, so opening a
             ' parent keeps its collapsed grandchildren closed. The first card shown that is not
             ' that child resets the limit.
-            Dim LastCardIndex As Integer = Me.MaxLevel
-            Dim UpLevelCardIndex As Integer
+            Dim CollapsedChildLevel As Integer = Me.MaxLevel
+            Dim CollapsedChildIndex As Integer
             For n = i + 1 To CInt(MaxCounter - 1)
                 If Cards(n).Enabled = True Then
                     If layerNo < Cards(n).Level And StartFlg = False Then
                         'Level1(i)→Level2(n)…Level4(n+3):apeared
-                        'LastCardIndexよりカードのレベルが深ければ
+                        'CollapsedChildLevelよりカードのレベルが深ければ
                         'すべての子が見えている状態であり、息子は高さだけ変更する
                         'レベルが1段(息子の息子が追加されていない状態)でなければ非表示
                         If Me.Sign(n).BackColor.Equals(Me.MultiCardColor) And _
-                                    LastCardIndex > Cards(n).Level Then
-                            LastCardIndex = Cards(n).Level
-                            UpLevelCardIndex = n
+                                    CollapsedChildLevel > Cards(n).Level Then
+                            CollapsedChildLevel = Cards(n).Level
+                            CollapsedChildIndex = n
                             LastFlg = True
                         End If
-                        If LastCardIndex < Cards(n).Level And LastFlg = True Then
+                        If CollapsedChildLevel < Cards(n).Level And LastFlg = True Then
                             'レベルが深すぎるカードは見えない状態にする
                             Cards(n).Display = False
                             Me.TextCards(n).Enabled = False
@@ -836,12 +836,12 @@ Public Class HiEditor
                             Me.Sign(n).Size = New System.Drawing.Size(Cards(n).Level * SpaceLength, Me.TextCards(n).Height)
                             Me.Sign(n).Location = New System.Drawing.Point(0, CInt(topLocation))
                             topLocation += Me.TextCards(n).Height
-                            If UpLevelCardIndex <> n Then
+                            If CollapsedChildIndex <> n Then
                                 LastFlg = False
-                                LastCardIndex = Me.MaxLevel
+                                CollapsedChildLevel = Me.MaxLevel
                             Else
-                                Me.Sign(UpLevelCardIndex).BackColor = Me.MultiCardColor
-                                Me.Sign(UpLevelCardIndex).BackgroundImage = MyImage1
+                                Me.Sign(CollapsedChildIndex).BackColor = Me.MultiCardColor
+                                Me.Sign(CollapsedChildIndex).BackgroundImage = MyImage1
                             End If
                         End If
                     Else
@@ -1271,19 +1271,19 @@ Public Class HiEditor
         '次のカードの位置を返す
         'Upの場合：indexに－1を足した最終要素がindexと等しい場合0を返す
         Dim i As Integer = 0
-        Dim UpDownKey As Integer
-        Dim StartKey As Integer
+        Dim UpDownStep As Integer
+        Dim EndIndex As Integer
         ' Any value other than Up is treated as Down.
         If UpDown = Direct.Up Then
-            UpDownKey = -1
-            StartKey = 0
+            UpDownStep = -1
+            EndIndex = 0
         Else
-            UpDownKey = 1
-            StartKey = CInt(MaxCounter - 1)
+            UpDownStep = 1
+            EndIndex = CInt(MaxCounter - 1)
         End If
         ' Nearest displayed, enabled card in the given direction. If none is found the function
         ' keeps its default of 0; going up from index 0 the loop does not run at all.
-        For i = index + UpDownKey To StartKey Step UpDownKey
+        For i = index + UpDownStep To EndIndex Step UpDownStep
             If Cards(i).Display And Cards(i).Enabled Then
                 GetNextCardIndex = i
                 Exit For
@@ -1485,11 +1485,11 @@ Public Class HiEditor
         Dim Key, Value As String
         Dim FontName, FontSize As String
 
-        Dim XmlReader As New System.Data.DataSet
-        '変数XmlReaderにFile_Nameファイルの内容を読み込む
-        XmlReader.ReadXml(Application.StartupPath & "\HiEditor.exe.config")
+        Dim ConfigData As New System.Data.DataSet
+        '変数ConfigDataにFile_Nameファイルの内容を読み込む
+        ConfigData.ReadXml(Application.StartupPath & "\HiEditor.exe.config")
 
-        With XmlReader
+        With ConfigData
             For i = 0 To .Tables(1).Rows.Count - 1
                 Key = .Tables(1).Rows(i).Item("key").ToString
                 Value = .Tables(1).Rows(i).Item("value").ToString
