@@ -36,7 +36,6 @@ Public Class HiEditor
     Dim fr As System.IO.StreamReader
     Dim fw As System.IO.StreamWriter
     Dim FileString As String
-    Dim strBuffer As System.Text.StringBuilder
     ''' <summary>
     ''' Cards, TextCards and Sign are parallel arrays indexed by card position. MaxCounter is the
     ''' count in use, not necessarily the array length.
@@ -169,7 +168,6 @@ Public Class HiEditor
         ' The open outline keeps its name, count and cards until the chosen file is accepted.
         Dim OpenFileName As String = Me.OpenFileDialogText.FileName
         Dim CardCount As Long
-        strBuffer = New System.Text.StringBuilder
         ' In Visual Basic an empty string compares equal to Nothing, so an empty file name also
         ' stops here.
         If OpenFileName = Nothing Or CDbl(retVal) = vbCancel Then
@@ -209,7 +207,6 @@ Public Class HiEditor
             fr = New IO.StreamReader(OpenFileName, System.Text.Encoding.Default)
             FileString = fr.ReadLine
             Dim CardIndex As Long = 0
-            Dim intCounter As Long = 0
             ' Comparing with Nothing also matches "", so an empty file and an empty first line
             ' both take the error branch.
             If FileString <> Nothing Then
@@ -377,7 +374,6 @@ Public Class HiEditor
             ' Labels are named "S" plus the index. Sign_Click strips the first character to get
             ' the index back.
             Sign(i).Name = "S" & i.ToString
-            Sign(i).BackgroundImage = MyImage
             Sign(i).Size = New System.Drawing.Size(Cards(i).Level * SpaceLength, Me.TextHeight)
             Sign(i).Location = New System.Drawing.Point(0, CInt(topMergin + Me.TextHeight))
             Sign(i).BackColor = SingleCardColor
@@ -424,7 +420,6 @@ Public Class HiEditor
     Private Sub HiEditor_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         Dim n As Integer
         Dim i As Integer
-        Dim c As Char
 
         If CtrlOn = True Then
             '＊＊＊ コントロールキーが押されていると同時にKeyDown処理を行う ＊＊＊
@@ -523,7 +518,6 @@ Public Class HiEditor
             CtrlOn = False
         ElseIf AltOn = True Then
             i = CInt(Me.ActiveControl.Name)
-            c = e.KeyChar
             AltOn = False
         End If
 
@@ -546,16 +540,14 @@ Public Class HiEditor
                         Dim LastCard As Long = GetLastCardIndex(CInt(i))
                         Dim Y As Integer = Sign(CInt(NextCard)).Location.Y
                         Dim Index As Long = NextCard
-                        Dim EndIndex As Long
                         Dim NextCard1, NextCard2 As sCard
                         Dim NextSign, NextSign1 As Label
                         Dim NextTextCards, NextTextCards1 As TextBox
 
                         'リオーダリング
-                        EndIndex = LastCard + 1
                         ' SEQ is the 1-based target slot. The moved block i..LastCard gets slots
                         ' from NextCard onward, and the cards it jumps over (NextCard..i-1) follow
-                        ' right after it. EndIndex is not read afterwards.
+                        ' right after it.
                         For n = i To LastCard
                             Index += 1
                             Cards(CInt(n)).SEQ = Index
@@ -606,13 +598,11 @@ Public Class HiEditor
                         Dim LastCard As Long = GetLastCardIndex(CInt(NextCard))
                         Dim Y As Integer = Sign(CInt(i)).Location.Y
                         Dim Index As Long = i
-                        Dim EndIndex As Long
                         Dim NextCard1, NextCard2 As sCard
                         Dim NextSign, NextSign1 As Label
                         Dim NextTextCards, NextTextCards1 As TextBox
 
                         'リオーダリング
-                        EndIndex = LastCard + 1
                         ' Mirror of the Up case. The next visible card and its hidden followers
                         ' (NextCard..LastCard) take slots from i onward, and card i's block
                         ' follows them. Afterwards slot NextCard holds the card that was at i, so
@@ -868,15 +858,14 @@ Public Class HiEditor
         ' index is deleted, stacking starts at its own top so the gap closes. Sign text is
         ' refreshed for the current PrefixMode.
         DrawOn = True
-        Dim i As Integer = index
         Dim n As Integer
         Dim topLocation As Long
-        If Cards(i).Enabled Then
-            topLocation = Me.TextCards(i).Location.Y + Me.TextCards(i).Height
+        If Cards(index).Enabled Then
+            topLocation = Me.TextCards(index).Location.Y + Me.TextCards(index).Height
         Else
-            topLocation = Me.TextCards(i).Location.Y
+            topLocation = Me.TextCards(index).Location.Y
         End If
-        For n = i + 1 To CInt(MaxCounter - 1)
+        For n = index + 1 To CInt(MaxCounter - 1)
             If Cards(n).Display And Cards(n).Enabled Then
                 Me.TextCards(n).Size = New System.Drawing.Size(Me.TextArea.Width - Scrollbar_RightMergin - (Cards(n).Level - 1) * SpaceLength, Me.TextCards(n).Height)
                 Me.TextCards(n).Location = New System.Drawing.Point(Me.SpaceLength * Cards(n).Level, CInt(topLocation))
@@ -919,19 +908,18 @@ Public Class HiEditor
     Private Sub RedrawSingleline(ByVal index As Integer)
         Try
             DrawOn = True
-            Dim i As Integer = index
             ' Hidden and deleted cards are left as they are. The card keeps its row (the sign's Y)
             ' and is resized to its level.
-            If Cards(i).Display And Cards(i).Enabled Then
-                Me.TextCards(i).Size = New System.Drawing.Size(Me.TextArea.Width - Scrollbar_RightMergin - (Cards(i).Level - 1) * SpaceLength, Me.TextCards(i).Height)
-                Me.TextCards(i).Location = New System.Drawing.Point(Me.SpaceLength * Cards(i).Level, Me.Sign(i).Location.Y)
-                Me.TextCards(i).Enabled = True
-                Me.TextCards(i).Visible = True
+            If Cards(index).Display And Cards(index).Enabled Then
+                Me.TextCards(index).Size = New System.Drawing.Size(Me.TextArea.Width - Scrollbar_RightMergin - (Cards(index).Level - 1) * SpaceLength, Me.TextCards(index).Height)
+                Me.TextCards(index).Location = New System.Drawing.Point(Me.SpaceLength * Cards(index).Level, Me.Sign(index).Location.Y)
+                Me.TextCards(index).Enabled = True
+                Me.TextCards(index).Visible = True
 
-                Me.Sign(i).Size = New System.Drawing.Size(Cards(i).Level * SpaceLength, Me.TextCards(i).Height)
-                Me.Sign(i).Text = CStr(Cards(i).Level)
-                Me.Sign(i).Enabled = True
-                Me.Sign(i).Visible = True
+                Me.Sign(index).Size = New System.Drawing.Size(Cards(index).Level * SpaceLength, Me.TextCards(index).Height)
+                Me.Sign(index).Text = CStr(Cards(index).Level)
+                Me.Sign(index).Enabled = True
+                Me.Sign(index).Visible = True
 
             End If
         Catch ex As Exception
@@ -1158,7 +1146,6 @@ Public Class HiEditor
     End Sub
 
     Private Sub MenuItemFileSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItemFileSave.Click
-        Dim str As New System.Text.StringBuilder
         If strFileName = Nothing Then
             MessageBox.Show("新規ファイルです。名前を付けて保存してください。", "注意", MessageBoxButtons.OK)
         Else
@@ -1167,8 +1154,6 @@ Public Class HiEditor
         End If
     End Sub
     Private Sub MenuNewFileSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuNewFileSave.Click
-        Dim str As New System.Text.StringBuilder
-
         Try
             Dim newFileName As String
 
@@ -1588,7 +1573,6 @@ Public Class HiEditor
         retVal = CStr(Me.OpenFileDialogText.ShowDialog)
 
         Dim strFileName As String = Me.OpenFileDialogText.FileName
-        Dim strBuffer As New System.Text.StringBuilder
         If strFileName = Nothing Or CDbl(retVal) = vbCancel Then
             MessageBox.Show("テキスト・ファイルの読込み処理を中断しました。", "注意")
             Exit Sub
