@@ -109,19 +109,19 @@ Public Class HiEditor
     Dim PrefixMode_func As Short = Ctrl_t
 #End Region
 #Region "　カスタマイズ可能なショートカットキー定義　"
-    Dim Edit_char As Char = CChar("e")
-    Dim Insert_char As Char = CChar("i")
-    Dim Delete_char As Char = CChar("d")
-    Dim eXtent_char As Char = CChar("z")
-    Dim Separate_char As Char = CChar("s")
-    Dim End_char As Char = CChar("q")
-    Dim CancelDel_char As Char = CChar("y")
-    Dim Large_char As Char = CChar("l")
-    Dim Mini_char As Char = CChar("m")
-    Dim Undo_char As Char = CChar("u")
-    Dim Add_char As Char = CChar("a")
-    Dim ReadText_char As Char = CChar("r")
-    Dim PrefixMode_char As Char = CChar("t")
+    Dim Edit_char As Char = "e"c
+    Dim Insert_char As Char = "i"c
+    Dim Delete_char As Char = "d"c
+    Dim eXtent_char As Char = "z"c
+    Dim Separate_char As Char = "s"c
+    Dim End_char As Char = "q"c
+    Dim CancelDel_char As Char = "y"c
+    Dim Large_char As Char = "l"c
+    Dim Mini_char As Char = "m"c
+    Dim Undo_char As Char = "u"c
+    Dim Add_char As Char = "a"c
+    Dim ReadText_char As Char = "r"c
+    Dim PrefixMode_char As Char = "t"c
 #End Region
 #End Region
 
@@ -160,17 +160,15 @@ Public Class HiEditor
         'ファイルが選択された場合は読み込む
         'メモ.txtのような行頭に.ではじまる行がカードとなる
         'カードのみのテキスト・ファイルのこと
-        Dim retVal As String
+        Dim retVal As DialogResult
         Me.OpenFileDialogText.Filter = "HiEditファイル|*.hed|テキストファイル|*.txt"
-        ' CStr of a DialogResult gives its number as text. vbCancel is 2, the same as
-        ' DialogResult.Cancel.
-        retVal = CStr(Me.OpenFileDialogText.ShowDialog)
+        retVal = Me.OpenFileDialogText.ShowDialog
         ' The open outline keeps its name, count and cards until the chosen file is accepted.
         Dim OpenFileName As String = Me.OpenFileDialogText.FileName
         Dim CardCount As Long
         ' In Visual Basic an empty string compares equal to Nothing, so an empty file name also
         ' stops here.
-        If OpenFileName = Nothing Or CDbl(retVal) = vbCancel Then
+        If OpenFileName = Nothing Or retVal = DialogResult.Cancel Then
             MessageBox.Show("ファイルを開く処理を中断しました。", "注意")
             Exit Sub
         End If
@@ -407,7 +405,7 @@ Public Class HiEditor
 #End Region
 
     Private Sub Sign_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        ChangeDispLevel(CInt(Int(CType(sender, Label).Name.Substring(1))))
+        ChangeDispLevel(CInt(CType(sender, Label).Name.Substring(1)))
     End Sub
     Private Sub Sign_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
@@ -529,7 +527,7 @@ Public Class HiEditor
         If EditOn = False Then Exit Sub
 
         'コントロールキーが押された場合の処理
-        Dim i As Long = CLng(Int(Me.ActiveControl.Name))
+        Dim i As Long = CLng(Me.ActiveControl.Name)
         Dim n As Long
         If e.Control = True Then
             CtrlOn = True
@@ -889,14 +887,14 @@ Public Class HiEditor
             DrawOn = True
             '入れ替えを行ったふたつのカードのY軸の位置を設定する。
             If index1 = 0 Then
-                Me.TextCards(index1).Location = New Point((Me.SpaceLength * Cards(CInt(index1)).Level), StartLocationY)
+                Me.TextCards(index1).Location = New Point((Me.SpaceLength * Cards(index1).Level), StartLocationY)
                 Me.Sign(index1).Location = New Point(0, StartLocationY)
             Else
-                Me.TextCards(index1).Location = New Point((Me.SpaceLength * Cards(CInt(index1)).Level), StartLocationY)
+                Me.TextCards(index1).Location = New Point((Me.SpaceLength * Cards(index1).Level), StartLocationY)
                 Me.Sign(index1).Location = New Point(0, StartLocationY)
             End If
-            Me.TextCards(index2).Location = New Point((Me.SpaceLength * Cards(CInt(index2)).Level), Me.TextCards(CInt(index1)).Location.Y + Me.TextCards(CInt(index1)).Height)
-            Me.Sign(index2).Location = New Point(0, Me.Sign(CInt(index1)).Location.Y + Me.Sign(CInt(index1)).Height)
+            Me.TextCards(index2).Location = New Point((Me.SpaceLength * Cards(index2).Level), Me.TextCards(index1).Location.Y + Me.TextCards(index1).Height)
+            Me.Sign(index2).Location = New Point(0, Me.Sign(index1).Location.Y + Me.Sign(index1).Height)
         Catch ex As Exception
             MessageBox.Show("ERROR=" & ex.ToString)
         Finally
@@ -1333,8 +1331,8 @@ Public Class HiEditor
                     ' The last card has no following card, so it cannot be marked collapsed.
                     If indexCounter < MaxCounter - 1 Then
                         If Cards(indexCounter + 1).Level > Cards(indexCounter).Level Then
-                            Me.Sign(CInt(indexCounter)).BackColor = Me.MultiCardColor
-                            Me.Sign(CInt(indexCounter)).BackgroundImage = Me.MyImage1
+                            Me.Sign(indexCounter).BackColor = Me.MultiCardColor
+                            Me.Sign(indexCounter).BackgroundImage = Me.MyImage1
                         End If
                     End If
                 ElseIf indexLevel < Level Then
@@ -1347,15 +1345,15 @@ Public Class HiEditor
                     Me.Sign(indexCounter).Enabled = True
                     If indexCounter < MaxCounter - 1 Then
                         If Cards(indexCounter + 1).Level > Level Then
-                            Me.Sign(CInt(indexCounter)).BackColor = Me.MultiCardColor
-                            Me.Sign(CInt(indexCounter)).BackgroundImage = Me.MyImage1
+                            Me.Sign(indexCounter).BackColor = Me.MultiCardColor
+                            Me.Sign(indexCounter).BackgroundImage = Me.MyImage1
                         Else
-                            Me.Sign(CInt(indexCounter)).BackColor = Me.SingleCardColor
-                            Me.Sign(CInt(indexCounter)).BackgroundImage = Me.MyImage
+                            Me.Sign(indexCounter).BackColor = Me.SingleCardColor
+                            Me.Sign(indexCounter).BackgroundImage = Me.MyImage
                         End If
                     Else
-                        Me.Sign(CInt(indexCounter)).BackColor = Me.SingleCardColor
-                        Me.Sign(CInt(indexCounter)).BackgroundImage = Me.MyImage
+                        Me.Sign(indexCounter).BackColor = Me.SingleCardColor
+                        Me.Sign(indexCounter).BackgroundImage = Me.MyImage
                     End If
 
                 ElseIf indexLevel > Level Then
@@ -1551,7 +1549,7 @@ Public Class HiEditor
                     Case "TextFontName"
                         FontName = Value
                     Case "TextFontSize"
-                        FontSize = Value.ToString
+                        FontSize = Value
                 End Select
             Next
         End With
@@ -1568,12 +1566,12 @@ Public Class HiEditor
         Me.OpenFileDialogText.Filter = "テキストファイル|*.txt"
         Dim FileString As String
         Dim fr As IO.StreamReader = Nothing
-        Dim retVal As String
+        Dim retVal As DialogResult
 
-        retVal = CStr(Me.OpenFileDialogText.ShowDialog)
+        retVal = Me.OpenFileDialogText.ShowDialog
 
         Dim strFileName As String = Me.OpenFileDialogText.FileName
-        If strFileName = Nothing Or CDbl(retVal) = vbCancel Then
+        If strFileName = Nothing Or retVal = DialogResult.Cancel Then
             MessageBox.Show("テキスト・ファイルの読込み処理を中断しました。", "注意")
             Exit Sub
         End If
@@ -1721,7 +1719,7 @@ Public Class HiEditor
 
         Value = System.Configuration.ConfigurationSettings.AppSettings("TextFontName")
         Dim FontSize As String = System.Configuration.ConfigurationSettings.AppSettings("TextFontSize")
-        If Value <> Nothing And IsNumeric(FontSize) Then TextBox_BodyFont = New System.Drawing.Font(Value, CSng(FontSize.ToString))
+        If Value <> Nothing And IsNumeric(FontSize) Then TextBox_BodyFont = New System.Drawing.Font(Value, CSng(FontSize))
 
     End Sub
     ''' <summary>
@@ -1776,7 +1774,7 @@ Public Class HiEditor
                     '前の行のレベルより現在行のレベルの方が浅い
                     '前の行より深いレベルをゼロクリアする
                     For Level = LastLevelSeq To Cards(CurrentLevelSeq).Level Step -1
-                        LevelCount(CInt(Level)) = 0
+                        LevelCount(Level) = 0
                     Next
                 End If
                 LevelCount(Cards(CurrentLevelSeq).Level - 1) = LevelCount(Cards(CurrentLevelSeq).Level - 1) + 1
