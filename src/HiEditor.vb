@@ -1480,37 +1480,37 @@ Public Class HiEditor
                     Case "EditKey"
                         KeyCode = Keyname.GetKeyCode(Value)
                         ' Same 1 to 26 rule as in LoadInitFile.
-                        If KeyCode > 0 And KeyCode <= 26 Then
+                        If KeyCode > 0 And KeyCode <= Ctrl_z Then
                             Me.Edit_func = CShort(KeyCode)
                             Me.Edit_char = CChar(Value.Substring(Value.Length - 1, 1))
                         End If
                     Case "InsertKey"
                         KeyCode = Keyname.GetKeyCode(Value)
-                        If KeyCode > 0 And KeyCode <= 26 Then
+                        If KeyCode > 0 And KeyCode <= Ctrl_z Then
                             Me.Insert_func = CShort(KeyCode)
                             Me.Insert_char = CChar(Value.Substring(Value.Length - 1, 1))
                         End If
                     Case "DeleteKey"
                         KeyCode = Keyname.GetKeyCode(Value)
-                        If KeyCode > 0 And KeyCode <= 26 Then
+                        If KeyCode > 0 And KeyCode <= Ctrl_z Then
                             Me.Delete_func = CShort(KeyCode)
                             Me.Delete_char = CChar(Value.Substring(Value.Length - 1, 1))
                         End If
                     Case "eXtentKey"
                         KeyCode = Keyname.GetKeyCode(Value)
-                        If KeyCode > 0 And KeyCode <= 26 Then
+                        If KeyCode > 0 And KeyCode <= Ctrl_z Then
                             Me.eXtent_func = CShort(KeyCode)
                             Me.eXtent_char = CChar(Value.Substring(Value.Length - 1, 1))
                         End If
                     Case "SeparateKey"
                         KeyCode = Keyname.GetKeyCode(Value)
-                        If KeyCode > 0 And KeyCode <= 26 Then
+                        If KeyCode > 0 And KeyCode <= Ctrl_z Then
                             Me.Separate_func = CShort(KeyCode)
                             Me.Separate_char = CChar(Value.Substring(Value.Length - 1, 1))
                         End If
                     Case "CancelKey"
                         KeyCode = Keyname.GetKeyCode(Value)
-                        If KeyCode > 0 And KeyCode <= 26 Then
+                        If KeyCode > 0 And KeyCode <= Ctrl_z Then
                             Me.CancelDel_func = CShort(KeyCode)
                             Me.CancelDel_char = CChar(Value.Substring(Value.Length - 1, 1))
                         End If
@@ -1618,56 +1618,56 @@ Public Class HiEditor
         KeyCode = Keyname.GetKeyCode(Value)
         ' Only codes 1 to 26, the Ctrl+letter range, are accepted. The _char field takes the last
         ' character of the setting, and an out-of-range value keeps the default.
-        If KeyCode > 0 And KeyCode <= 26 Then
+        If KeyCode > 0 And KeyCode <= Ctrl_z Then
             Edit_func = CShort(KeyCode)
             Edit_char = CChar(Value.Substring(Value.Length - 1, 1))
         End If
 
         Value = System.Configuration.ConfigurationSettings.AppSettings("InsertKey")
         KeyCode = Keyname.GetKeyCode(Value)
-        If KeyCode > 0 And KeyCode <= 26 Then
+        If KeyCode > 0 And KeyCode <= Ctrl_z Then
             Insert_func = CShort(KeyCode)
             Insert_char = CChar(Value.Substring(Value.Length - 1, 1))
         End If
 
         Value = System.Configuration.ConfigurationSettings.AppSettings("DeleteKey")
         KeyCode = Keyname.GetKeyCode(Value)
-        If KeyCode > 0 And KeyCode <= 26 Then
+        If KeyCode > 0 And KeyCode <= Ctrl_z Then
             Delete_func = CShort(KeyCode)
             Delete_char = CChar(Value.Substring(Value.Length - 1, 1))
         End If
 
         Value = System.Configuration.ConfigurationSettings.AppSettings("eXtentKey")
         KeyCode = Keyname.GetKeyCode(Value)
-        If KeyCode > 0 And KeyCode <= 26 Then
+        If KeyCode > 0 And KeyCode <= Ctrl_z Then
             eXtent_func = CShort(KeyCode)
             eXtent_char = CChar(Value.Substring(Value.Length - 1, 1))
         End If
 
         Value = System.Configuration.ConfigurationSettings.AppSettings("SeparateKey")
         KeyCode = Keyname.GetKeyCode(Value)
-        If KeyCode > 0 And KeyCode <= 26 Then
+        If KeyCode > 0 And KeyCode <= Ctrl_z Then
             Separate_func = CShort(KeyCode)
             Separate_char = CChar(Value.Substring(Value.Length - 1, 1))
         End If
 
         Value = System.Configuration.ConfigurationSettings.AppSettings("CancelKey")
         KeyCode = Keyname.GetKeyCode(Value)
-        If KeyCode > 0 And KeyCode <= 26 Then
+        If KeyCode > 0 And KeyCode <= Ctrl_z Then
             CancelDel_func = CShort(KeyCode)
             CancelDel_char = CChar(Value.Substring(Value.Length - 1, 1))
         End If
 
         Value = System.Configuration.ConfigurationSettings.AppSettings("LargeKey")
         KeyCode = Keyname.GetKeyCode(Value)
-        If KeyCode > 0 And KeyCode <= 26 Then
+        If KeyCode > 0 And KeyCode <= Ctrl_z Then
             Large_func = CShort(KeyCode)
             Large_char = CChar(Value.Substring(Value.Length - 1, 1))
         End If
 
         Value = System.Configuration.ConfigurationSettings.AppSettings("MiniKey")
         KeyCode = Keyname.GetKeyCode(Value)
-        If KeyCode > 0 And KeyCode <= 26 Then
+        If KeyCode > 0 And KeyCode <= Ctrl_z Then
             Mini_func = CShort(KeyCode)
             Mini_char = CChar(Value.Substring(Value.Length - 1, 1))
         End If
@@ -1675,7 +1675,7 @@ Public Class HiEditor
         Value = System.Configuration.ConfigurationSettings.AppSettings("AddKey")
         If Value <> "" Then
             KeyCode = Keyname.GetKeyCode(Value)
-            If KeyCode > 0 And KeyCode <= 26 Then
+            If KeyCode > 0 And KeyCode <= Ctrl_z Then
                 Add_func = CShort(KeyCode)
                 Add_char = CChar(Value.Substring(Value.Length - 1, 1))
             End If
@@ -1684,7 +1684,7 @@ Public Class HiEditor
         Value = System.Configuration.ConfigurationSettings.AppSettings("ReadTextKey")
         If Value <> "" Then
             KeyCode = Keyname.GetKeyCode(Value)
-            If KeyCode > 0 And KeyCode <= 26 Then
+            If KeyCode > 0 And KeyCode <= Ctrl_z Then
                 ReadText_func = CShort(KeyCode)
                 ReadText_char = CChar(Value.Substring(Value.Length - 1, 1))
             End If
@@ -1693,7 +1693,7 @@ Public Class HiEditor
         Value = System.Configuration.ConfigurationSettings.AppSettings("PrefixModeKey")
         If Value <> "" Then
             KeyCode = Keyname.GetKeyCode(Value)
-            If KeyCode > 0 And KeyCode <= 26 Then
+            If KeyCode > 0 And KeyCode <= Ctrl_z Then
                 PrefixMode_func = CShort(KeyCode)
                 PrefixMode_char = CChar(Value.Substring(Value.Length - 1, 1))
             End If
