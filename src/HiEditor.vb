@@ -80,19 +80,19 @@ Public Class HiEditor
     ''' With Ctrl held, a letter key arrives in KeyPress as its position in the alphabet: Ctrl+A is
     ''' 1 and Ctrl+Z is 26.
     ''' </summary>
-    Dim Ctrl_a As Short = 1     '8>Add Card
-    Dim Ctrl_d As Short = 4     '8>Delete Card
-    Dim Ctrl_e As Short = 5     '8>Edit Text Cave
-    Dim Ctrl_i As Short = 9     '8>Insert Card
-    Dim Ctrl_l As Short = 12    '8>Large
-    Dim Ctrl_m As Short = 13    '8>Mini
-    Dim Ctrl_q As Short = 17    '8>Exit
-    Dim Ctrl_r As Short = 18    '8>Read Text File
-    Dim Ctrl_s As Short = 19    '8>Separate Card
-    Dim Ctrl_t As Short = 20    '8>Toggle Prefix
-    Dim Ctrl_u As Short = 21    '8>Undo
-    Dim Ctrl_y As Short = 25    '8>Cancel Delete
-    Dim Ctrl_z As Short = 26    '8>Extent
+    Dim Ctrl_a As Short = 1     'Add Card
+    Dim Ctrl_d As Short = 4     'Delete Card
+    Dim Ctrl_e As Short = 5     'Edit Text Cave
+    Dim Ctrl_i As Short = 9     'Insert Card
+    Dim Ctrl_l As Short = 12    'Large
+    Dim Ctrl_m As Short = 13    'Mini
+    Dim Ctrl_q As Short = 17    'Exit
+    Dim Ctrl_r As Short = 18    'Read Text File
+    Dim Ctrl_s As Short = 19    'Separate Card
+    Dim Ctrl_t As Short = 20    'Toggle Prefix
+    Dim Ctrl_u As Short = 21    'Undo
+    Dim Ctrl_y As Short = 25    'Cancel Delete
+    Dim Ctrl_z As Short = 26    'Extent
 
     Dim Edit_func As Short = Ctrl_e
     Dim Insert_func As Short = Ctrl_i
