@@ -591,8 +591,8 @@ Public Class HiEditor
 
                 Case KeyArrowDown                               'カードを下に移動する
                     ' Needs a displayed card below; GetNextCardIndex gives 0 when there is none.
-                    If i >= 0 And i < MaxCounter - 1 AndAlso GetNextCardIndex(CInt(i), Direct.Down) > i Then
-                        Dim NextCard As Long = GetNextCardIndex(CInt(i), Direct.Down)
+                    Dim NextCard As Long = GetNextCardIndex(CInt(i), Direct.Down)
+                    If i >= 0 And i < MaxCounter - 1 AndAlso NextCard > i Then
                         Dim LastCard As Long = GetLastCardIndex(CInt(NextCard))
                         Dim Y As Integer = Sign(CInt(i)).Location.Y
                         Dim Index As Long = i
